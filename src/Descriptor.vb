@@ -328,7 +328,7 @@ Public Class Descriptor
             '----------------------------------------------------  ME version -----------------------------
             listview2.Items.Add(" ")
             listview2.Items.Add("------ME-Region Details-------")
-            listview2.Items.Add("Me Version: " + me_Class.PullMeDetails(filepath))
+            listview2.Items.Add("Me Version: " + me_Class.PullMeDetails(filepath)(0))
             ' Scrolls so the last added line is visible.
             listview2.EnsureVisible((listview2.Items.Count) - 1)
 

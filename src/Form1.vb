@@ -26,7 +26,7 @@ Public Class Form1
                     Dim descriptorPatt As New Descriptor
                     Dim ex As New HpBios
                     ex.Extract(OpenFileDialog1.FileName, ListView3)
-                    ex.GetBiosFiles("c:\Laptoprefix", HpBiosSelection, SelectorBtn)
+                    ex.GetBiosFiles("c:/Dormevia", HpBiosSelection, SelectorBtn)
                     If BiosContent.Contains("HPBIOSUPDREC.exe") Then
                         HpManual.Checked = True
                         HPAuto.Enabled = False
@@ -116,13 +116,13 @@ Public Class Form1
                     If HPOldBios.Text = "Select HP Old Bios" Then
                         MessageBox.Show("OLD Bios File not Selected")
                     End If
-                    MessageBox.Show("This Function Not added Yet. Wait For Next Version. Goto C:\laptoprefix folder for file.")
+                    MessageBox.Show("This Function Not added Yet. Wait For Next Version. Goto C:\Dormevia folder for file.")
                 ElseIf ecHpbtn.Checked = True Then
                     Dim newec As New HpBios
                     Dim BiosContent = ""
                     Dim Filename = ""
-                    Dim extfile = "c:\laptoprefix\" + SelectorBtn.Name
-                    Dim decfile = "c:\laptoprefix\" + SelectorBtn.Name + ".dec"
+                    Dim extfile = "c:/Dormevia/" + SelectorBtn.Name
+                    Dim decfile = "c:/Dormevia/" + SelectorBtn.Name + ".dec"
                     Dim ecb As New EcBios
                     newec.Ecdecode(SelectorBtn)
                     ' The decoded .dec file wins over the raw extracted file. If neither exists,
@@ -188,13 +188,13 @@ Public Class Form1
 
         Dim urlPostData As String = "ASCsideAds=submit"
         Dim Text As String
-        Dim url As String = "http://ads.example/bios-login/"
+        Dim url As String = My.Settings.HadsUrl
 
         Text = Loaddata(url, urlPostData)
         ' Loaddata returns exactly "Notice:" on any failure, so this loop repeats the POST until a
         ' reply without that text arrives, and the form does not finish loading until then.
         While Text.Contains("Notice:")
-            url = "http://ads.example/bios-login/"
+            url = My.Settings.HadsUrl
             Text = Loaddata(url, urlPostData)
             If Text.Contains("Notice:") Then
                 MsgBox(Text)
@@ -207,7 +207,7 @@ Public Class Form1
 
     Private Sub SideAds_Click(sender As Object, e As EventArgs) Handles SideAds.Click
         Dim urlPostData As String = "ASCsideAds=submit&ASCAdsclick=yes"
-        Dim url As String = "http://ads.example/bios-login/"
+        Dim url As String = My.Settings.HadsUrl
         Dim target As String = CStr(Loaddata(url, urlPostData))
         Dim link As Uri = Nothing
         ' Only absolute http or https addresses are opened, so a reply holding a local path or
@@ -218,10 +218,10 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Closing this form brings Share back into view.
+    ''' Closing this form brings LoginForm1 back into view.
     ''' </summary>
     Private Sub Form1_close(sender As Object, e As EventArgs) Handles Me.Closed
-        Share.Show()
+        LoginForm1.Show()
     End Sub
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load

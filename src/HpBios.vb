@@ -20,7 +20,7 @@ Public Class HpBios
 
 
     Public Function Extract(ByRef filePath As String, ByRef listviewHP As ListView)
-        Dim hpFolder As String = "c:\Dormevia"
+        Dim hpFolder As String = "c:/Dormevia"
         ' Wiping the work folder keeps a previous BIOS's files out of the list.
         If Directory.Exists(hpFolder) Then
             My.Computer.FileSystem.DeleteDirectory(hpFolder, FileIO.DeleteDirectoryOption.DeleteAllContents)
@@ -34,20 +34,20 @@ Public Class HpBios
 
 
 
-            My.Computer.FileSystem.CopyFile(filePath, "c:\Dormevia\bios.exe", True)
+            My.Computer.FileSystem.CopyFile(filePath, "c:/Dormevia/bios.exe", True)
             listviewHP.Items.Add("Bios File Loaded Successfully.")
             listviewHP.EnsureVisible(listviewHP.Items.Count - 1)
 
             Dim pi As ProcessStartInfo = New ProcessStartInfo
             pi.FileName = "c:\Zipper\7z.exe"
-            pi.Arguments = " e c:\Dormevia\bios.exe -aoa -oc:\dormevia" 'Extracting Exe main Toolkit file with 7zip.
+            pi.Arguments = " e c:/Dormevia/bios.exe -aoa -oc:/Dormevia" 'Extracting Exe main Toolkit file with 7zip.
             pi.WindowStyle = ProcessWindowStyle.Hidden
             Dim p As Process = Process.Start(pi)
             p.WaitForExit()
 
 
             ' Removed so the copy is not counted or unpacked again below.
-            My.Computer.FileSystem.DeleteFile("c:\Dormevia\bios.exe")
+            My.Computer.FileSystem.DeleteFile("c:/Dormevia/bios.exe")
 
             ' Getting Number of Files in biosfolder.
             Dim Number() As String = Directory.GetFiles(hpFolder)
@@ -62,13 +62,13 @@ Public Class HpBios
 
                 Dim out As String = Number(0)
                 ' for loop for extraction of files and delete source file.
-                Dim dr As New DirectoryInfo("c:\Dormevia")
+                Dim dr As New DirectoryInfo("c:/Dormevia")
                 For i = 0 To Number.Length - 1
                     Dim extension As String = Path.GetExtension(Number(i)).ToLower()
                     If extension = ".exe" Or extension = ".cab" Then
                         ' Pulls only firmware extensions from every subfolder (-r) into the one
                         ' work folder. -aoa overwrites files of the same name without asking.
-                        pi.Arguments = " e """ & Number(i) & """ -aoa -oc:\dormevia  *.fd *.bin *.wph *.rom -r" 'Extracting Exe Files .
+                        pi.Arguments = " e """ & Number(i) & """ -aoa -oc:/Dormevia  *.fd *.bin *.wph *.rom -r" 'Extracting Exe Files .
                         p = Process.Start(pi)
                         p.WaitForExit()
                         My.Computer.FileSystem.DeleteFile(Number(i))
@@ -76,7 +76,7 @@ Public Class HpBios
 
                 Next
             Else
-                Dim dri As New DirectoryInfo("c:\Dormevia")
+                Dim dri As New DirectoryInfo("c:/Dormevia")
                 Dim fInfoArr() As System.IO.FileInfo = dri.GetFiles()
                 For Each singlefile In fInfoArr
                     If Not (singlefile.Extension.ToLower() = ".fd" Or singlefile.Extension.ToLower() = ".bin" Or singlefile.Extension.ToLower() = ".wph" Or singlefile.Extension.ToLower() = ".rom" Or singlefile.Extension.ToLower() = ".hdr") Then
@@ -164,7 +164,7 @@ Public Class HpBios
         Dim pi As ProcessStartInfo = New ProcessStartInfo
         pi.FileName = "c:\Zipper\DormeviaHP.exe"
         ' The output name is the input name plus ".dec", which is the name Autochecked looks for.
-        pi.Arguments = " -d c:\dormevia\" + selectedBtn.Name + " -o c:\dormevia\" + selectedBtn.Name + ".dec"
+        pi.Arguments = " -d c:/Dormevia/" + selectedBtn.Name + " -o c:/Dormevia/" + selectedBtn.Name + ".dec"
         pi.WindowStyle = ProcessWindowStyle.Hidden
         Try
             Dim p As Process = Process.Start(pi)
@@ -176,16 +176,16 @@ Public Class HpBios
     End Function
     Public Function Autochecked(ByRef listview3 As ListView, ByRef selectedBtn As RadioButton, ByRef savefileDialog1 As SaveFileDialog)
         Dim desc As New Descriptor
-        listview3.Items.Add(desc.CheckDescriptor("c:\dormevia\" + selectedBtn.Name))
+        listview3.Items.Add(desc.CheckDescriptor("c:/Dormevia/" + selectedBtn.Name))
         listview3.EnsureVisible(listview3.Items.Count - 1)
         ' The text must match CheckDescriptor's result exactly, or decoding is skipped.
-        If desc.CheckDescriptor("c:\dormevia\" + selectedBtn.Name) = "No Discriptor found" Then
+        If desc.CheckDescriptor("c:/Dormevia/" + selectedBtn.Name) = "No Discriptor found" Then
             listview3.Items.Add("DeCoding....")
             listview3.EnsureVisible(listview3.Items.Count - 1)
 
             Dim pi2 As ProcessStartInfo = New ProcessStartInfo
             pi2.FileName = "c:\Zipper\DormeviaHP.exe"
-            pi2.Arguments = " -d c:\dormevia\" + selectedBtn.Name + " -o c:\dormevia\" + selectedBtn.Name + ".dec"
+            pi2.Arguments = " -d c:/Dormevia/" + selectedBtn.Name + " -o c:/Dormevia/" + selectedBtn.Name + ".dec"
             pi2.WindowStyle = ProcessWindowStyle.Hidden
             Try
                 Dim p1 As Process = Process.Start(pi2)
@@ -199,15 +199,15 @@ Public Class HpBios
 
         ' The decoded copy is used whenever it exists, even one left by an earlier decode when the
         ' raw file has a descriptor.
-        If File.Exists("c:\dormevia\" + selectedBtn.Name + ".dec") Then
-            Dim foundLocation = desc.FindDescriptor("c:\dormevia\" + selectedBtn.Name + ".dec", "0")
-            Dim val As Object = desc.FMBA("c:\dormevia\" + selectedBtn.Name + ".dec", foundLocation)
-            Dim valid = desc.Validatefmba("c:\dormevia\" + selectedBtn.Name + ".dec", val)
+        If File.Exists("c:/Dormevia/" + selectedBtn.Name + ".dec") Then
+            Dim foundLocation = desc.FindDescriptor("c:/Dormevia/" + selectedBtn.Name + ".dec", "0")
+            Dim val As Object = desc.FMBA("c:/Dormevia/" + selectedBtn.Name + ".dec", foundLocation)
+            Dim valid = desc.Validatefmba("c:/Dormevia/" + selectedBtn.Name + ".dec", val)
 
             ' A result of "0" keeps the first location; any other value becomes a new start for
             ' the search.
             If valid <> "0" Then
-                foundLocation = desc.FindDescriptor("c:\dormevia\" + selectedBtn.Name + ".dec", valid)
+                foundLocation = desc.FindDescriptor("c:/Dormevia/" + selectedBtn.Name + ".dec", valid)
             End If
             ' "ff" is the not-found result of FindDescriptor.
             If foundLocation = "ff" Then
@@ -215,25 +215,25 @@ Public Class HpBios
                 Return "0"
             End If
 
-            Dim getnumberofbioschip = desc.GetNumberOfBiosChips("c:\dormevia\" + selectedBtn.Name + ".dec", foundLocation)
+            Dim getnumberofbioschip = desc.GetNumberOfBiosChips("c:/Dormevia/" + selectedBtn.Name + ".dec", foundLocation)
             ' 0 means one chip and 1 means two. Any other value falls through to the message below
             ' and nothing is saved.
             If Hex(getnumberofbioschip(0).ToString()) = 0 Then
-                Dim getsizeOfbioschips = desc.GetSizeOfBiosChips("c:\dormevia\" + selectedBtn.Name + ".dec", foundLocation, 1)
+                Dim getsizeOfbioschips = desc.GetSizeOfBiosChips("c:/Dormevia/" + selectedBtn.Name + ".dec", foundLocation, 1)
                 listview3.Items.Add("Bios use 1 Single Chip structure with " + Chipsize(getsizeOfbioschips(0)))
                 listview3.EnsureVisible(listview3.Items.Count - 1)
 
                 Call SaveHpFile(Chipsize(getsizeOfbioschips(0)) + "_Bios.bin", _
-                    "c:\dormevia\" + selectedBtn.Name + ".dec", _
+                    "c:/Dormevia/" + selectedBtn.Name + ".dec", _
                      foundLocation, getsizeOfbioschips(0), savefileDialog1)
             ElseIf Hex(getnumberofbioschip(0).ToString()) = 1 Then
-                Dim getsizeOfbioschips = desc.GetSizeOfBiosChips("c:\dormevia\" + selectedBtn.Name + ".dec", foundLocation, 2)
+                Dim getsizeOfbioschips = desc.GetSizeOfBiosChips("c:/Dormevia/" + selectedBtn.Name + ".dec", foundLocation, 2)
                 listview3.Items.Add("Bios use 2 Chip structure with " _
                                        + Chipsize(getsizeOfbioschips(0)) + " and " + Chipsize(getsizeOfbioschips(1)))
                 listview3.EnsureVisible(listview3.Items.Count - 1)
 
                 Call SaveHpFile(Chipsize(getsizeOfbioschips(0)) + "_Bios.bin", _
-                   "c:\dormevia\" + selectedBtn.Name + ".dec", _
+                   "c:/Dormevia/" + selectedBtn.Name + ".dec", _
                     foundLocation, getsizeOfbioschips(0), savefileDialog1)
 
                 ' The second chip's image follows the first. Location "10" with limit "7FFFFF"
@@ -242,19 +242,19 @@ Public Class HpBios
                 Dim newfoundLocation As String = Hex(CInt("&H" + foundLocation) + 1 + CInt("&H" + getsizeOfbioschips(0)))
                 MessageBox.Show("Click Ok to Save SubBios Secoundry File.")
                 Call SaveHpFile(Chipsize(getsizeOfbioschips(1)) + "_Bios.bin", _
-                   "c:\dormevia\" + selectedBtn.Name + ".dec", _
+                   "c:/Dormevia/" + selectedBtn.Name + ".dec", _
                    newfoundLocation, getsizeOfbioschips(1), savefileDialog1)
 
 
             Else
                 MessageBox.Show("Maybe older version.Descriptor not found.TRY Manual Mode")
             End If
-        ElseIf File.Exists("c:\dormevia\" + selectedBtn.Name) Then
-            Dim foundLocation = desc.FindDescriptor("c:\dormevia\" + selectedBtn.Name, "0")
-            Dim val As Object = desc.FMBA("c:\dormevia\" + selectedBtn.Name, foundLocation)
-            Dim valid = desc.Validatefmba("c:\dormevia\" + selectedBtn.Name, val)
+        ElseIf File.Exists("c:/Dormevia/" + selectedBtn.Name) Then
+            Dim foundLocation = desc.FindDescriptor("c:/Dormevia/" + selectedBtn.Name, "0")
+            Dim val As Object = desc.FMBA("c:/Dormevia/" + selectedBtn.Name, foundLocation)
+            Dim valid = desc.Validatefmba("c:/Dormevia/" + selectedBtn.Name, val)
             If valid <> "0" Then
-                foundLocation = desc.FindDescriptor("c:\dormevia\" + selectedBtn.Name, valid)
+                foundLocation = desc.FindDescriptor("c:/Dormevia/" + selectedBtn.Name, valid)
             End If
             If foundLocation = "ff" Then
                 MessageBox.Show("maybe older version. Descriptor not found.")
@@ -262,21 +262,21 @@ Public Class HpBios
             End If
 
 
-            Dim getnumberofbioschip = desc.GetNumberOfBiosChips("c:\dormevia\" + selectedBtn.Name, foundLocation)
+            Dim getnumberofbioschip = desc.GetNumberOfBiosChips("c:/Dormevia/" + selectedBtn.Name, foundLocation)
             If Hex("&H" + getnumberofbioschip(0).ToString()) = 0 Then
-                Dim getsizeOfbioschips = desc.GetSizeOfBiosChips("c:\dormevia\" + selectedBtn.Name, foundLocation, 1)
+                Dim getsizeOfbioschips = desc.GetSizeOfBiosChips("c:/Dormevia/" + selectedBtn.Name, foundLocation, 1)
                 listview3.Items.Add("Bios use 1 Single Chip structure with " + Chipsize(getsizeOfbioschips(0)))
                 listview3.EnsureVisible(listview3.Items.Count - 1)
                 Call SaveHpFile(Chipsize(getsizeOfbioschips(0)) + "_Bios.bin", _
-                    "c:\dormevia\" + selectedBtn.Name, _
+                    "c:/Dormevia/" + selectedBtn.Name, _
                      foundLocation, getsizeOfbioschips(0), savefileDialog1)
             ElseIf Hex("&H" + getnumberofbioschip(0).ToString()) = 1 Then
-                Dim getsizeOfbioschips = desc.GetSizeOfBiosChips("c:\dormevia\" + selectedBtn.Name, foundLocation, 2)
+                Dim getsizeOfbioschips = desc.GetSizeOfBiosChips("c:/Dormevia/" + selectedBtn.Name, foundLocation, 2)
                 listview3.Items.Add("Bios use 2 Chip structure with " + Chipsize(getsizeOfbioschips(0)) + " and " + Chipsize(getsizeOfbioschips(1)))
                 listview3.EnsureVisible(listview3.Items.Count - 1)
 
                 Call SaveHpFile(Chipsize(getsizeOfbioschips(0)) + "_Bios.bin", _
-                   "c:\dormevia\" + selectedBtn.Name, _
+                   "c:/Dormevia/" + selectedBtn.Name, _
                     foundLocation, getsizeOfbioschips(0), savefileDialog1)
 
                 MessageBox.Show("Click Ok to Save SubBios Secoundry File.")
@@ -286,7 +286,7 @@ Public Class HpBios
                 Dim newfoundLocation As String = Hex(CInt("&H" + foundLocation) + 1 + CInt("&H" + getsizeOfbioschips(0)))
 
                 Call SaveHpFile(Chipsize(getsizeOfbioschips(1)) + "_Bios.bin", _
-                   "c:\dormevia\" + selectedBtn.Name, _
+                   "c:/Dormevia/" + selectedBtn.Name, _
                    newfoundLocation.ToString(), getsizeOfbioschips(1), savefileDialog1)
 
             Else

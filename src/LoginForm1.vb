@@ -17,7 +17,7 @@ Public Class LoginForm1
         ' tool_req_key and tool_resend in the other handlers.
         Dim poststring As String = "Uname=" & UsernameTextBox.Text & "&Uemail=" & emailTextBox.Text & "&Uhash=" & DownloadKeyTextBox.Text & "&appName=" & My.Settings.Happ & "&appVer=" & My.Settings.HappVer & "&mac=" & mac.Text & "&tool_login_e1236=submit"
 
-        Dim webUrl As String = "https://login.example/bios-login/"
+        Dim webUrl As String = My.Settings.HloginUrl
         Loaddata(webUrl, poststring)
 
     End Sub
@@ -40,7 +40,7 @@ Public Class LoginForm1
             Exit Sub
         End If
         Dim poststring As String = "userName=" & UsernameTextBox.Text & "&userEmail=" & emailTextBox.Text & "&mac=" & mac.Text & "&tool_req_key=submit1"
-        Dim webUrl As String = "https://login.example/bios-login/"
+        Dim webUrl As String = My.Settings.HloginUrl
         Loaddata(webUrl, poststring)
 
 
@@ -108,7 +108,7 @@ Public Class LoginForm1
             Exit Sub
         End If
         Dim poststring As String = "userName=" & UsernameTextBox.Text & "&userEmail=" & emailTextBox.Text & "&mac=" & mac.Text & "&tool_resend=yes"
-        Dim webUrl As String = "https://login.example/bios-login/"
+        Dim webUrl As String = My.Settings.HloginUrl
         Loaddata(webUrl, poststring)
     End Sub
     Function GetMac()
