@@ -1,0 +1,187 @@
+Imports HPBsetup.My
+
+<Collection("Program")>
+Public Class ExtractorTests
+    Private ReadOnly standIns As StandIns
+
+    Public Sub New(standIns As StandIns)
+        Me.standIns = standIns
+    End Sub
+
+    Private Shared Function Lines(form As Form1) As String()
+        Return form.ListView3.Items.Cast(Of ListViewItem)().Select(Function(item) item.Text).ToArray()
+    End Function
+
+    Private Shared Function Listed(form As Form1) As String()
+        Return form.HpBiosSelection.Controls.Cast(Of RadioButton)().Select(Function(button) button.Name).OrderBy(Function(name) name).ToArray()
+    End Function
+
+    Private Shared Function Files(ParamArray entries As Object()) As Dictionary(Of String, Byte())
+        Dim result As New Dictionary(Of String, Byte())
+        For i = 0 To entries.Length - 1 Step 2
+            result.Add(CStr(entries(i)), CType(entries(i + 1), Byte()))
+        Next
+        Return result
+    End Function
+
+    <Fact>
+    Public Sub LoadShowsTheBannerThatTheAdServerNames()
+        Using form As New Form1()
+            form.Show()
+            Assert.Equal(standIns.Root & "blank.png", form.SideAds.ImageLocation)
+            Assert.Contains("POST / ASCsideAds=submit", standIns.Output().Split(ControlChars.Lf))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BannerClickHandsTheAdServersTargetToTheBrowser()
+        Using form As New Form1()
+            form.Show()
+            ' This Mono hands no address to a browser: Process.Start throws for the address it gets.
+            Assert.Throws(Of ComponentModel.Win32Exception)(Sub() Click(form.SideAds))
+            Assert.Contains("ASCsideAds=submit&ASCAdsclick=yes", standIns.Output())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelectHpBiosUnpacksThePackageAndListsItsFirmware()
+        Dim package As String = Images.Package("sp1.exe", Files("a.bin", Flash(8192, 16), "b.fd", Flash(8192, 16), "readme.txt", New Byte() {1}))
+        Using form As New Form1(), modals As New Modals(package)
+            form.Show()
+            Click(form.hpBiosSelectBtn)
+            Assert.Equal({"a.bin", "b.fd"}, Listed(form))
+            Assert.True(form.HpBiosSelection.Controls.Cast(Of RadioButton)().Last().Checked)
+            Assert.Equal({package, "Bios File Loaded Successfully.", "Extarct Successfully."}, {form.hpBiosSelectBtn.Text}.Concat(Lines(form)))
+            Assert.True(form.HPAuto.Checked)
+            Assert.Empty(modals.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelectHpBiosRefusesOtherFilesAndPackagesWithoutFirmware()
+        Dim other As String = Images.Package("sp1.zip", Files("a.bin", Flash(8192, 16)))
+        Dim empty As String = Images.Package("sp1.exe", Files("readme.txt", New Byte() {1}))
+        Using form As New Form1(), modals As New Modals(other, empty)
+            form.Show()
+            Click(form.hpBiosSelectBtn)
+            Click(form.hpBiosSelectBtn)
+            Assert.Equal({"Please Select Proper HP/Compaq Executable Bios File.", "No Files - Cancle"}, modals.Messages)
+            Assert.Equal("Select HP Bios", form.hpBiosSelectBtn.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelectHpOldBiosListsItsMeVersion()
+        Dim old As String = Path.Combine(NewFolder(), "old.bin")
+        Dim image As Byte() = Flash(8192, 16)
+        MeVersion(image, &H1000)
+        File.WriteAllBytes(old, image)
+        Using form As New Form1(), modals As New Modals(old)
+            form.Show()
+            form.HpManual.Checked = True
+            Click(form.HPOldBios)
+            Assert.Equal({"OLD Bios Loaded Successfully.", "11.8.50.3425"}, Lines(form))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ModeButtonsSwitchTheOldBiosButtonAndTheSaveCaption()
+        Using form As New Form1()
+            form.Show()
+            form.ecHpbtn.Checked = True
+            Assert.Equal({"False", "Save EC Bios"}, {form.HPOldBios.Enabled.ToString(), form.MakeHpBios.Text})
+            form.HpManual.Checked = True
+            Assert.Equal({"True", "Save Bios"}, {form.HPOldBios.Enabled.ToString(), form.MakeHpBios.Text})
+            form.HPAuto.Checked = True
+            Assert.Equal({"False", "Save Bios"}, {form.HPOldBios.Enabled.ToString(), form.MakeHpBios.Text})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveBiosInAutoModeSavesTheChipImage()
+        Dim image As Byte() = Flash(&H80000, &H10, 1, 0)
+        Dim saved As String = Path.Combine(NewFolder(), "chip.bin")
+        Using form As New Form1(), modals As New Modals(Images.Package("sp2.exe", Files("main.bin", image)), saved)
+            form.Show()
+            Click(form.hpBiosSelectBtn)
+            Click(form.MakeHpBios)
+            Assert.Equal({"File Descriptor Version-2", "Bios use 1 Single Chip structure with 512kb"}, Lines(form).Skip(2))
+            Assert.Equal(image, File.ReadAllBytes(saved))
+            Assert.Empty(modals.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveBiosInAutoModeSavesEachOfTwoChipsFromItsOwnOffset()
+        Dim image As Byte() = Flash(&H100000, &H10, 2, 0)
+        Dim folder As String = NewFolder()
+        Using form As New Form1(), modals As New Modals(Images.Package("sp2.exe", Files("main.bin", image)), Path.Combine(folder, "1.bin"), Path.Combine(folder, "2.bin"))
+            form.Show()
+            Click(form.hpBiosSelectBtn)
+            Click(form.MakeHpBios)
+            Assert.Equal("Bios use 2 Chip structure with 512kb and 512kb", Lines(form).Last())
+            Assert.Equal({"Click Ok to Save SubBios Secoundry File."}, modals.Messages)
+            Assert.Equal(Part(image, 0, &H80000), File.ReadAllBytes(Path.Combine(folder, "1.bin")))
+            Assert.Equal(Part(image, &H80000, &H80000), File.ReadAllBytes(Path.Combine(folder, "2.bin")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveBiosDecodesAnImageWithoutADescriptorAtItsStart()
+        Dim image As Byte() = Flash(&H81000, &H1010, 1, 0)
+        Dim saved As String = Path.Combine(NewFolder(), "chip.bin")
+        Using form As New Form1(), modals As New Modals(Images.Package("sp2.exe", Files("main.bin", image)), saved)
+            form.Show()
+            Click(form.hpBiosSelectBtn)
+            Click(form.MakeHpBios)
+            Assert.Equal({"No Discriptor found", "DeCoding....", "Bios use 1 Single Chip structure with 512kb"}, Lines(form).Skip(2))
+            Assert.Equal(Part(image, &H1000, &H80000), File.ReadAllBytes(saved))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveBiosWithoutAChosenBiosSaysSo()
+        Using form As New Form1(), modals As New Modals()
+            form.Show()
+            Click(form.MakeHpBios)
+            Assert.Equal({"Bios File not Selected"}, modals.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PackageWithTheRecoveryToolForcesManualModeWhoseSaveIsNotAddedYet()
+        Dim recovery As Byte() = File.ReadAllBytes(Images.Package("rec.zip", Files("main.bin", Flash(8192, 16))))
+        Using form As New Form1(), modals As New Modals(Images.Package("sp3.exe", Files("HPBIOSUPDREC.exe", recovery)))
+            form.Show()
+            Click(form.hpBiosSelectBtn)
+            Assert.Equal({"main.bin"}, Listed(form))
+            Assert.True(form.HpManual.Checked And Not form.HPAuto.Enabled)
+            Click(form.MakeHpBios)
+            Assert.Equal({"OLD Bios File not Selected", "This Function Not added Yet. Wait For Next Version. Goto C:\Dormevia folder for file."}, modals.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveEcBiosSavesThe128KbFirmwareFoundByItsSignature()
+        Dim image As Byte() = Flash(&H40000, -1)
+        Array.Copy(Text.Encoding.ASCII.GetBytes("ENE Haru"), 0, image, &H10008, 8)
+        Dim saved As String = Path.Combine(NewFolder(), "ec.bin")
+        Using form As New Form1(), modals As New Modals(Images.Package("sp4.exe", Files("main.bin", image)), saved)
+            form.Show()
+            Click(form.hpBiosSelectBtn)
+            form.ecHpbtn.Checked = True
+            Click(form.MakeHpBios)
+            Assert.Equal({"ENE Found"}, modals.Messages)
+            Assert.Equal(Part(image, &H10000, 131072), File.ReadAllBytes(saved))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheExtractorBringsTheLoginWindowBack()
+        Dim form As New Form1()
+        form.Show()
+        form.Close()
+        Assert.True(MyProject.Forms.LoginForm1.Visible)
+        MyProject.Forms.LoginForm1.Hide()
+    End Sub
+End Class
