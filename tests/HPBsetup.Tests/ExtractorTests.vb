@@ -97,46 +97,45 @@ Public Class ExtractorTests
         End Using
     End Sub
 
+    ' Selects a package holding image as main.bin, saves it in Auto mode into the given files and
+    ' gives the lines listed after the unpacking.
+    Private Shared Function SaveBios(image As Byte(), messages As List(Of String), ParamArray saves As String()) As String()
+        Using form As New Form1(), modals As New Modals({Images.Package("sp2.exe", Files("main.bin", image))}.Concat(saves).ToArray())
+            form.Show()
+            Click(form.hpBiosSelectBtn)
+            Click(form.MakeHpBios)
+            messages.AddRange(modals.Messages)
+            Return Lines(form).Skip(2).ToArray()
+        End Using
+    End Function
+
     <Fact>
     Public Sub SaveBiosInAutoModeSavesTheChipImage()
         Dim image As Byte() = Flash(&H80000, &H10, 1, 0)
         Dim saved As String = Path.Combine(NewFolder(), "chip.bin")
-        Using form As New Form1(), modals As New Modals(Images.Package("sp2.exe", Files("main.bin", image)), saved)
-            form.Show()
-            Click(form.hpBiosSelectBtn)
-            Click(form.MakeHpBios)
-            Assert.Equal({"File Descriptor Version-2", "Bios use 1 Single Chip structure with 512kb"}, Lines(form).Skip(2))
-            Assert.Equal(image, File.ReadAllBytes(saved))
-            Assert.Empty(modals.Messages)
-        End Using
+        Dim messages As New List(Of String)
+        Assert.Equal({"File Descriptor Version-2", "Bios use 1 Single Chip structure with 512kb"}, SaveBios(image, messages, saved))
+        Assert.Equal(image, File.ReadAllBytes(saved))
+        Assert.Empty(messages)
     End Sub
 
     <Fact>
     Public Sub SaveBiosInAutoModeSavesEachOfTwoChipsFromItsOwnOffset()
         Dim image As Byte() = Flash(&H100000, &H10, 2, 0)
         Dim folder As String = NewFolder()
-        Using form As New Form1(), modals As New Modals(Images.Package("sp2.exe", Files("main.bin", image)), Path.Combine(folder, "1.bin"), Path.Combine(folder, "2.bin"))
-            form.Show()
-            Click(form.hpBiosSelectBtn)
-            Click(form.MakeHpBios)
-            Assert.Equal("Bios use 2 Chip structure with 512kb and 512kb", Lines(form).Last())
-            Assert.Equal({"Click Ok to Save SubBios Secoundry File."}, modals.Messages)
-            Assert.Equal(Part(image, 0, &H80000), File.ReadAllBytes(Path.Combine(folder, "1.bin")))
-            Assert.Equal(Part(image, &H80000, &H80000), File.ReadAllBytes(Path.Combine(folder, "2.bin")))
-        End Using
+        Dim messages As New List(Of String)
+        Assert.Equal("Bios use 2 Chip structure with 512kb and 512kb", SaveBios(image, messages, Path.Combine(folder, "1.bin"), Path.Combine(folder, "2.bin")).Last())
+        Assert.Equal({"Click Ok to Save SubBios Secoundry File."}, messages)
+        Assert.Equal(Part(image, 0, &H80000), File.ReadAllBytes(Path.Combine(folder, "1.bin")))
+        Assert.Equal(Part(image, &H80000, &H80000), File.ReadAllBytes(Path.Combine(folder, "2.bin")))
     End Sub
 
     <Fact>
     Public Sub SaveBiosDecodesAnImageWithoutADescriptorAtItsStart()
         Dim image As Byte() = Flash(&H81000, &H1010, 1, 0)
         Dim saved As String = Path.Combine(NewFolder(), "chip.bin")
-        Using form As New Form1(), modals As New Modals(Images.Package("sp2.exe", Files("main.bin", image)), saved)
-            form.Show()
-            Click(form.hpBiosSelectBtn)
-            Click(form.MakeHpBios)
-            Assert.Equal({"No Discriptor found", "DeCoding....", "Bios use 1 Single Chip structure with 512kb"}, Lines(form).Skip(2))
-            Assert.Equal(Part(image, &H1000, &H80000), File.ReadAllBytes(saved))
-        End Using
+        Assert.Equal({"No Discriptor found", "DeCoding....", "Bios use 1 Single Chip structure with 512kb"}, SaveBios(image, New List(Of String), saved))
+        Assert.Equal(Part(image, &H1000, &H80000), File.ReadAllBytes(saved))
     End Sub
 
     <Fact>
