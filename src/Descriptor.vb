@@ -23,9 +23,9 @@ Public Class Descriptor
                     For i = 0 To 3
                         If Descriptor_Signature(i).ToString("X2") = buff(loc + i).ToString("X2") Then
                             temp = temp + 1
-                            ' Returns once the count reaches 3, so a hit needs three matching
-                            ' bytes starting with the first signature byte.
-                            If temp = 3 Then
+                            ' Returns once the count reaches 4, so a hit needs all four
+                            ' signature bytes.
+                            If temp = 4 Then
                                 ' Adds the search start back so the result is an absolute file
                                 ' offset. Example: fromLocation "0" and a match at index 0x10
                                 ' return "10".
@@ -66,7 +66,7 @@ Public Class Descriptor
         ' bit. Example: 0x05 gives "00000101".
         sizeAddress_Binary_0 = sizeAddress_Binary_0.PadLeft(8, "0")
 
-        NumberOfBiosChips_HEX = NumberOfBiosChips_Current(0).ToString("X2")
+        NumberOfBiosChips_HEX = NumberOfBiosChips_Current(0)
         ' A byte at descriptor + 7 below 3 selects 3-bit size codes; any other value selects 4-bit
         ' codes.
         If NumberOfBiosChips_HEX < 3 Then 'for single and dual channel separate calculation is required.
@@ -191,7 +191,7 @@ Public Class Descriptor
         Dim FCBA_Hex_Address_0 As Byte() = File.ReadAllBytes(filePath).Skip(CInt("&H" + Descriptorlocation) + 4).Take(1).ToArray
         Dim FCBA_Hex_Address_1 As String
         FCBA_Hex_Address_1 = FCBA_Hex_Address_0(0).ToString("X2") & "0"
-        Dim i = CInt(FCBA_Hex_Address_1) - 10
+        Dim i = CInt("&H" + FCBA_Hex_Address_1) - 10
         ' The base is counted from 16 bytes before the signature. Example: signature at "10" and
         ' byte 0x03 gives 0x10 - 0x10 + 0x30 = "30".
         Return (CInt("&H" + Descriptorlocation) - &H10 + CInt("&H" + FCBA_Hex_Address_1)).ToString("X2")
@@ -209,7 +209,7 @@ Public Class Descriptor
     Public Function ReadDataFromFile(ByRef listview2 As ListView, ByRef filepath As String)
         Dim Validate_Hex = ""
         Dim pick_Hex_values = "5AA5F00F"
-        Dim bios_FileStream As FileStream = New FileStream(filepath, IO.FileMode.Open)
+        Dim bios_FileStream As FileStream = New FileStream(filepath, IO.FileMode.Open, IO.FileAccess.Read)
         Dim BINARY_SIGNATURE As BinaryReader = New BinaryReader(bios_FileStream)
         Dim bios_Class As HpBios = New HpBios()
         Dim me_Class As MeRegionFunctions = New MeRegionFunctions()

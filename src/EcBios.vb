@@ -7,16 +7,17 @@ Public Class EcBios
         Dim bytesMatched As Int32 = 0
         Dim patten As Byte() = bytesToFind
 
-        For startIndex As Int32 = 0 To biosBytes.Length - 1
+        For startIndex As Int32 = 0 To biosBytes.Length - patten.Length
+            bytesMatched = 0
             If biosBytes.GetValue(startIndex) = patten(0) Then
                 For i As Int32 = 0 To patten.Length - 1
                     If patten.GetValue(i) = biosBytes.GetValue(startIndex + i) Then
                         'found matching byte
                         bytesMatched += 1
 
-                        ' bytesMatched is not reset for each start index. A 6-byte pattern returns
-                        ' after 5 matches.
-                        If bytesMatched > patten.Length - 2 Then
+                        ' The count starts again at each start index, and only the whole pattern
+                        ' is a match.
+                        If bytesMatched = patten.Length Then
                             Return startIndex.ToString("X2")
                         End If
 
@@ -53,7 +54,7 @@ Public Class EcBios
         Dim patten As Byte() = tofind
 
         Try
-            For startIndex As Int32 = 0 To biosBytes.Length - 1
+            For startIndex As Int32 = 0 To biosBytes.Length - patten.Length
                 bytesMatched = 0
                 If biosBytes(startIndex).ToString("X2") = patten(0).ToString("X2") Then
                     For i As Int32 = 0 To patten.Length - 1
@@ -61,7 +62,7 @@ Public Class EcBios
                             'found matching byte
                             bytesMatched += 1
 
-                            If bytesMatched = 2 Then
+                            If bytesMatched = patten.Length Then
                                 ' This adds the skipped offset back so the result is an offset in
                                 ' the whole image. With fromLocation "100" and a match at 20, the
                                 ' result is 120.
@@ -106,6 +107,7 @@ Public Class EcBios
         Dim tt As Object
         'ENE Ha
         tt = FindByteInBios(findble, path)
+        If tt = "&H0" Then Return MessageBox.Show("No Ec Bios Found.")
         Dim p As Int32
         ' The firmware starts 8 bytes before the signature. A match at 1008 gives a start of 1000.
         p = CInt("&H" + tt) - 8
@@ -118,6 +120,7 @@ Public Class EcBios
         Dim p As Int32
         Dim tt As Object
         tt = FindByteInBios(findble, path)
+        If tt = "&H0" Then Return MessageBox.Show("No Ec Bios Found.")
 
         ' The firmware starts 0x40 bytes before the A5 run. A match at 2040 gives a start of 2000.
         p = CInt("&H" + tt) - &H40

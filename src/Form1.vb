@@ -191,13 +191,14 @@ Public Class Form1
         Dim url As String = My.Settings.HadsUrl
 
         Text = Loaddata(url, urlPostData)
-        ' Loaddata returns exactly "Notice:" on any failure, so this loop repeats the POST until a
-        ' reply without that text arrives, and the form does not finish loading until then.
+        ' Loaddata returns exactly "Notice:" on any failure, so the POST is tried once more; a
+        ' second failure is shown and the form loads without a banner.
         While Text.Contains("Notice:")
             url = My.Settings.HadsUrl
             Text = Loaddata(url, urlPostData)
             If Text.Contains("Notice:") Then
                 MsgBox(Text)
+                Exit While
             End If
         End While
 

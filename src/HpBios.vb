@@ -2,19 +2,22 @@ Imports System.IO
 
 Public Class HpBios
     Public Function ReadData(ByRef path As String, ByRef STARTADD As Integer, ByRef ENDADD As Integer) As Object
-        Dim fs As New FileStream(path, FileMode.Open)
+        Dim fs As New FileStream(path, FileMode.Open, FileAccess.Read)
         Dim br As BinaryReader = New BinaryReader(fs)
         Dim fmba As String = ""
         ' Reads backwards from STARTADD down to ENDADD, so little-endian bytes come out as a
         ' most-significant-first hex string. Bytes 00 00 80 FF at offsets 0 to 3, read with
         ' STARTADD 3 and ENDADD 0, give "FF800000". If STARTADD is below ENDADD the loop does not
         ' run and "" is returned.
-        For i = STARTADD To ENDADD Step -1
-            br.BaseStream.Position = i
-            fmba &= br.ReadByte().ToString("X2")
-        Next
-        fs.Close()
-        br.Close()
+        Try
+            For i = STARTADD To ENDADD Step -1
+                br.BaseStream.Position = i
+                fmba &= br.ReadByte().ToString("X2")
+            Next
+        Finally
+            fs.Close()
+            br.Close()
+        End Try
         Return fmba
     End Function
 
@@ -60,7 +63,7 @@ Public Class HpBios
             If Number.Length < 10 Then
 
 
-                Dim out As String = Number(0)
+                Dim out As String = Number.FirstOrDefault()
                 ' for loop for extraction of files and delete source file.
                 Dim dr As New DirectoryInfo("c:/Dormevia")
                 For i = 0 To Number.Length - 1
@@ -164,7 +167,7 @@ Public Class HpBios
         Dim pi As ProcessStartInfo = New ProcessStartInfo
         pi.FileName = "c:\Zipper\DormeviaHP.exe"
         ' The output name is the input name plus ".dec", which is the name Autochecked looks for.
-        pi.Arguments = " -d c:/Dormevia/" + selectedBtn.Name + " -o c:/Dormevia/" + selectedBtn.Name + ".dec"
+        pi.Arguments = " -d ""c:/Dormevia/" + selectedBtn.Name + """ -o ""c:/Dormevia/" + selectedBtn.Name + ".dec"""
         pi.WindowStyle = ProcessWindowStyle.Hidden
         Try
             Dim p As Process = Process.Start(pi)
@@ -185,7 +188,7 @@ Public Class HpBios
 
             Dim pi2 As ProcessStartInfo = New ProcessStartInfo
             pi2.FileName = "c:\Zipper\DormeviaHP.exe"
-            pi2.Arguments = " -d c:/Dormevia/" + selectedBtn.Name + " -o c:/Dormevia/" + selectedBtn.Name + ".dec"
+            pi2.Arguments = " -d ""c:/Dormevia/" + selectedBtn.Name + """ -o ""c:/Dormevia/" + selectedBtn.Name + ".dec"""
             pi2.WindowStyle = ProcessWindowStyle.Hidden
             Try
                 Dim p1 As Process = Process.Start(pi2)

@@ -1,20 +1,23 @@
 Public Class MeRegionFunctions
     Public Function ReadData(ByRef path As String, ByRef STARTADD As Integer, ByRef ENDADD As Integer)
 
-        Dim fs As New IO.FileStream(path, IO.FileMode.Open)
+        Dim fs As New IO.FileStream(path, IO.FileMode.Open, IO.FileAccess.Read)
         Dim br As New IO.BinaryReader(fs)
         Dim str As String = ""
 
         ' Walking from the higher offset down reverses the bytes, so a little-endian field reads
         ' as big-endian hex: bytes 0B 00 give "000B". If STARTADD is below ENDADD, "" is returned.
-        For i As Integer = STARTADD To ENDADD Step -1
-            br.BaseStream.Position = i
-            str = str & br.ReadByte().ToString("X2")
+        Try
+            For i As Integer = STARTADD To ENDADD Step -1
+                br.BaseStream.Position = i
+                str = str & br.ReadByte().ToString("X2")
 
-        Next
+            Next
 
-        fs.Close()
-        br.Close()
+        Finally
+            fs.Close()
+            br.Close()
+        End Try
 
         Return str
 
@@ -26,7 +29,7 @@ Public Class MeRegionFunctions
         Dim searchByteTextBytes As Byte() = System.Text.Encoding.UTF8.GetBytes(searchText)
         Dim foundPattern As Integer = 0
 
-        For index = fromLocation To FileBinaryContent.Length() - 1
+        For index = fromLocation To FileBinaryContent.Length() - searchByteTextBytes.Length
 
             If (FileBinaryContent.GetValue(index) = searchByteTextBytes(0)) Then
 

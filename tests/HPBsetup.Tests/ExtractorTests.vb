@@ -34,6 +34,20 @@ Public Class ExtractorTests
     End Sub
 
     <Fact>
+    Public Sub LoadWithoutTheAdServerTriesOnceMoreThenShowsTheForm()
+        Using form As New Form1(), modals As New Modals(), back As New Timer With {.Interval = 3000}
+            ' Brings the ad server back after a while, so that a load that keeps retrying ends.
+            AddHandler back.Tick, Sub() MySettings.Default("HadsUrl") = standIns.Root
+            MySettings.Default("HadsUrl") = "http://127.0.0.1:0/"
+            back.Start()
+            form.Show()
+            MySettings.Default("HadsUrl") = standIns.Root
+            Assert.Equal({"WebSite UnReachable. Check your Internet connection.", "WebSite UnReachable. Check your Internet connection.", "Notice:"}, modals.Messages)
+            Assert.True(form.Visible)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub BannerClickHandsTheAdServersTargetToTheBrowser()
         Using form As New Form1()
             form.Show()
@@ -61,11 +75,15 @@ Public Class ExtractorTests
     Public Sub SelectHpBiosRefusesOtherFilesAndPackagesWithoutFirmware()
         Dim other As String = Images.Package("sp1.zip", Files("a.bin", Flash(8192, 16)))
         Dim empty As String = Images.Package("sp1.exe", Files("readme.txt", New Byte() {1}))
-        Using form As New Form1(), modals As New Modals(other, empty)
+        ' An .exe that 7-Zip cannot unpack leaves the work folder empty.
+        Dim plain As String = Path.Combine(NewFolder(), "sp1.exe")
+        File.WriteAllBytes(plain, New Byte() {1, 2, 3})
+        Using form As New Form1(), modals As New Modals(other, empty, plain)
             form.Show()
             Click(form.hpBiosSelectBtn)
             Click(form.hpBiosSelectBtn)
-            Assert.Equal({"Please Select Proper HP/Compaq Executable Bios File.", "No Files - Cancle"}, modals.Messages)
+            Click(form.hpBiosSelectBtn)
+            Assert.Equal({"Please Select Proper HP/Compaq Executable Bios File.", "No Files - Cancle", "No Files - Cancle"}, modals.Messages)
             Assert.Equal("Select HP Bios", form.hpBiosSelectBtn.Text)
         End Using
     End Sub
@@ -161,16 +179,26 @@ Public Class ExtractorTests
     End Sub
 
     <Fact>
-    Public Sub SaveEcBiosSavesThe128KbFirmwareFoundByItsSignature()
+    Public Sub SaveEcBiosSavesThe128KbFirmwareFoundByItsWholeSignatureOrSaysThereIsNone()
         Dim image As Byte() = Flash(&H40000, -1)
+        ' Parts of the signature before the whole one.
+        Array.Copy(Text.Encoding.ASCII.GetBytes("EXE Ha"), 0, image, &H100, 6)
+        Array.Copy(Text.Encoding.ASCII.GetBytes("ENE Hx"), 0, image, &H200, 6)
         Array.Copy(Text.Encoding.ASCII.GetBytes("ENE Haru"), 0, image, &H10008, 8)
+        ' An ITE image without its signature, but with the signature's first byte at its end.
+        Dim ite As Byte() = Flash(&H40000, -1)
+        Array.Copy(Text.Encoding.ASCII.GetBytes("ITE Tech"), 0, ite, &H100, 8)
+        ite(ite.Length - 1) = &HA5
         Dim saved As String = Path.Combine(NewFolder(), "ec.bin")
-        Using form As New Form1(), modals As New Modals(Images.Package("sp4.exe", Files("main.bin", image)), saved)
+        Using form As New Form1(), modals As New Modals(Images.Package("sp4.exe", Files("main.bin", image)), saved, Images.Package("sp5.exe", Files("main.bin", ite)))
             form.Show()
             Click(form.hpBiosSelectBtn)
             form.ecHpbtn.Checked = True
             Click(form.MakeHpBios)
-            Assert.Equal({"ENE Found"}, modals.Messages)
+            Click(form.hpBiosSelectBtn)
+            form.ecHpbtn.Checked = True
+            Click(form.MakeHpBios)
+            Assert.Equal({"ENE Found", "ITE Found", "No Ec Bios Found."}, modals.Messages)
             Assert.Equal(Part(image, &H10000, 131072), File.ReadAllBytes(saved))
         End Using
     End Sub

@@ -41,6 +41,8 @@ Public Class PartsTests
     Public Sub ManualEcSavesFromWhereTheOldEcStartsOrSaysTheUserCancelled()
         Dim oldEc As Byte() = {&HEC, &HE1, &HE2, &HE3, &HE4, &HE5, &HE6, &HE7, &HE8}
         Dim newBios As Byte() = Flash(&H30000, -1)
+        ' The old EC's first two bytes before its whole start.
+        Array.Copy(oldEc, 0, newBios, &H1000, 2)
         Array.Copy(oldEc, 0, newBios, &H2000, 8)
         Dim target As String = Path.Combine(NewFolder(), "ec.bin")
         Dim list As New ListView()
