@@ -191,7 +191,6 @@ Public Class Descriptor
         Dim FCBA_Hex_Address_0 As Byte() = File.ReadAllBytes(filePath).Skip(CInt("&H" + Descriptorlocation) + 4).Take(1).ToArray
         Dim FCBA_Hex_Address_1 As String
         FCBA_Hex_Address_1 = FCBA_Hex_Address_0(0).ToString("X2") & "0"
-        Dim i = CInt("&H" + FCBA_Hex_Address_1) - 10
         ' The base is counted from 16 bytes before the signature. Example: signature at "10" and
         ' byte 0x03 gives 0x10 - 0x10 + 0x30 = "30".
         Return (CInt("&H" + Descriptorlocation) - &H10 + CInt("&H" + FCBA_Hex_Address_1)).ToString("X2")

@@ -23,7 +23,6 @@ Public Class Form1
                 ' which forces Manual mode and disables Auto.
                 Dim BiosContent = File.ReadAllText(hpBiosSelectBtn.Text)
                 If Path.GetExtension(hpBiosSelectBtn.Text).ToLower = ".exe" Then
-                    Dim descriptorPatt As New Descriptor
                     Dim ex As New HpBios
                     ex.Extract(OpenFileDialog1.FileName, ListView3)
                     ex.GetBiosFiles("c:/Dormevia", HpBiosSelection, SelectorBtn)

@@ -63,9 +63,7 @@ Public Class HpBios
             If Number.Length < 10 Then
 
 
-                Dim out As String = Number.FirstOrDefault()
                 ' for loop for extraction of files and delete source file.
-                Dim dr As New DirectoryInfo("c:/Dormevia")
                 For i = 0 To Number.Length - 1
                     Dim extension As String = Path.GetExtension(Number(i)).ToLower()
                     If extension = ".exe" Or extension = ".cab" Then
@@ -79,7 +77,7 @@ Public Class HpBios
 
                 Next
             Else
-                Dim dri As New DirectoryInfo("c:/Dormevia")
+                Dim dri As New DirectoryInfo(hpFolder)
                 Dim fInfoArr() As System.IO.FileInfo = dri.GetFiles()
                 For Each singlefile In fInfoArr
                     If Not (singlefile.Extension.ToLower() = ".fd" Or singlefile.Extension.ToLower() = ".bin" Or singlefile.Extension.ToLower() = ".wph" Or singlefile.Extension.ToLower() = ".rom" Or singlefile.Extension.ToLower() = ".hdr") Then
