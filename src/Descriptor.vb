@@ -19,9 +19,9 @@ Public Class Descriptor
             Dim temp = 0
             For loc As Integer = 0 To buff.Length - 1
                 temp = 0
-                If buff(loc).ToString("X2") = Descriptor_Signature(0).ToString("X2") Then
+                If buff(loc) = Descriptor_Signature(0) Then
                     For i = 0 To 3
-                        If Descriptor_Signature(i).ToString("X2") = buff(loc + i).ToString("X2") Then
+                        If Descriptor_Signature(i) = buff(loc + i) Then
                             temp = temp + 1
                             ' Returns once the count reaches 4, so a hit needs all four
                             ' signature bytes.
@@ -29,7 +29,7 @@ Public Class Descriptor
                                 ' Adds the search start back so the result is an absolute file
                                 ' offset. Example: fromLocation "0" and a match at index 0x10
                                 ' return "10".
-                                loc = CInt("&H" + fromLocation) + CInt("&H" + loc.ToString("X2"))
+                                loc = CInt("&H" + fromLocation) + loc
                                 Return loc.ToString("X2")
                             End If
                         Else
@@ -53,11 +53,10 @@ Public Class Descriptor
     End Function
 
     Public Function GetSizeOfBiosChips(ByRef path As String, ByRef Descriptorlocation As String, ByRef num As Integer)
-        Dim NumberOfBiosChips_HEX As Integer
         Dim sizeAddress_HEX_0 As Object
         Dim sizeAddress_Binary_0 As String
         Dim SizeOfBiosChips As String()
-        Dim NumberOfBiosChips_Current As Byte() = File.ReadAllBytes(path).Skip(CInt("&H" + Descriptorlocation) + 7).Take(1).ToArray
+        Dim NumberOfRegions As Byte() = File.ReadAllBytes(path).Skip(CInt("&H" + Descriptorlocation) + 7).Take(1).ToArray
 
         sizeAddress_HEX_0 = FCBA(path, Descriptorlocation) ' Figure out bios address in hex.
         ' Reads the byte at the FCBA address as binary text.
@@ -66,10 +65,9 @@ Public Class Descriptor
         ' bit. Example: 0x05 gives "00000101".
         sizeAddress_Binary_0 = sizeAddress_Binary_0.PadLeft(8, "0")
 
-        NumberOfBiosChips_HEX = NumberOfBiosChips_Current(0)
         ' A byte at descriptor + 7 below 3 selects 3-bit size codes; any other value selects 4-bit
         ' codes.
-        If NumberOfBiosChips_HEX < 3 Then 'for single and dual channel separate calculation is required.
+        If NumberOfRegions(0) < 3 Then 'for single and dual channel separate calculation is required.
             Dim s1_0, s2_0 As String
             ' Chip 1 uses bits 2..0 and chip 2 uses bits 5..3. With "00000101", chip 1 is "101"
             ' (FFFFFF) and chip 2 is "000".

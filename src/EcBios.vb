@@ -5,19 +5,18 @@ Public Class EcBios
     Public Function FindByteInBios(ByRef bytesToFind As Byte(), ByRef FromFilePath As String)
         Dim biosBytes As Byte() = File.ReadAllBytes(FromFilePath)
         Dim bytesMatched As Int32 = 0
-        Dim patten As Byte() = bytesToFind
 
-        For startIndex As Int32 = 0 To biosBytes.Length - patten.Length
+        For startIndex As Int32 = 0 To biosBytes.Length - bytesToFind.Length
             bytesMatched = 0
-            If biosBytes.GetValue(startIndex) = patten(0) Then
-                For i As Int32 = 0 To patten.Length - 1
-                    If patten.GetValue(i) = biosBytes.GetValue(startIndex + i) Then
+            If biosBytes(startIndex) = bytesToFind(0) Then
+                For i As Int32 = 0 To bytesToFind.Length - 1
+                    If bytesToFind(i) = biosBytes(startIndex + i) Then
                         'found matching byte
                         bytesMatched += 1
 
                         ' The count starts again at each start index, and only the whole pattern
                         ' is a match.
-                        If bytesMatched = patten.Length Then
+                        If bytesMatched = bytesToFind.Length Then
                             Return startIndex.ToString("X2")
                         End If
 
@@ -51,23 +50,22 @@ Public Class EcBios
         ' Only the first 8 bytes of the old firmware are used as the pattern.
         tofind = tofind.Take(8).ToArray
         Dim bytesMatched As Int32 = 0
-        Dim patten As Byte() = tofind
 
         Try
-            For startIndex As Int32 = 0 To biosBytes.Length - patten.Length
+            For startIndex As Int32 = 0 To biosBytes.Length - tofind.Length
                 bytesMatched = 0
-                If biosBytes(startIndex).ToString("X2") = patten(0).ToString("X2") Then
-                    For i As Int32 = 0 To patten.Length - 1
-                        If patten(i).ToString("X2") = biosBytes(startIndex + i).ToString("X2") Then
+                If biosBytes(startIndex) = tofind(0) Then
+                    For i As Int32 = 0 To tofind.Length - 1
+                        If tofind(i) = biosBytes(startIndex + i) Then
                             'found matching byte
                             bytesMatched += 1
 
-                            If bytesMatched = patten.Length Then
+                            If bytesMatched = tofind.Length Then
                                 ' This adds the skipped offset back so the result is an offset in
                                 ' the whole image. With fromLocation "100" and a match at 20, the
                                 ' result is 120.
-                                startIndex = CInt("&H" & fromLocation) + CInt("&H" & startIndex.ToString("X2"))
-                                MessageBox.Show(startIndex.ToString("X2") & "")
+                                startIndex = CInt("&H" & fromLocation) + startIndex
+                                MessageBox.Show(startIndex.ToString("X2"))
                                 'This EC Location Relative 
                                 Return startIndex.ToString("X2")
                             End If

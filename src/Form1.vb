@@ -4,8 +4,7 @@ Public Class Form1
     Dim SelectorBtn As New RadioButton
     Public Sub Button_Click(sender As Object, e As EventArgs)
         ' DirectCast throws if this is attached to a control that is not a RadioButton.
-        Dim selected As RadioButton = DirectCast(sender, RadioButton)
-        SelectorBtn = selected
+        SelectorBtn = DirectCast(sender, RadioButton)
     End Sub
     Private Sub HpBiosSelectBtn_Click(sender As Object, e As EventArgs) Handles hpBiosSelectBtn.Click
         ListView3.Clear()
@@ -162,8 +161,7 @@ Public Class Form1
         Try
             Dim request As WebRequest = WebRequest.Create(url)
             request.Method = "POST"
-            Dim postData As String = urlPostdata
-            Dim byteArray As Byte() = System.Text.Encoding.UTF8.GetBytes(postData)
+            Dim byteArray As Byte() = System.Text.Encoding.UTF8.GetBytes(urlPostdata)
             request.ContentType = "application/x-www-form-urlencoded"
             request.ContentLength = byteArray.Length
 
@@ -193,7 +191,6 @@ Public Class Form1
         ' Loaddata returns exactly "Notice:" on any failure, so the POST is tried once more; a
         ' second failure is shown and the form loads without a banner.
         While Text.Contains("Notice:")
-            url = My.Settings.HadsUrl
             Text = Loaddata(url, urlPostData)
             If Text.Contains("Notice:") Then
                 MsgBox(Text)
@@ -208,7 +205,7 @@ Public Class Form1
     Private Sub SideAds_Click(sender As Object, e As EventArgs) Handles SideAds.Click
         Dim urlPostData As String = "ASCsideAds=submit&ASCAdsclick=yes"
         Dim url As String = My.Settings.HadsUrl
-        Dim target As String = CStr(Loaddata(url, urlPostData))
+        Dim target As String = Loaddata(url, urlPostData)
         Dim link As Uri = Nothing
         ' Only absolute http or https addresses are opened, so a reply holding a local path or
         ' another scheme is never passed to Process.Start.

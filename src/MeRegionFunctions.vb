@@ -31,11 +31,11 @@ Public Class MeRegionFunctions
 
         For index = fromLocation To FileBinaryContent.Length() - searchByteTextBytes.Length
 
-            If (FileBinaryContent.GetValue(index) = searchByteTextBytes(0)) Then
+            If (FileBinaryContent(index) = searchByteTextBytes(0)) Then
 
                 For searchIndex = 0 To searchText.Length() - 1
 
-                    If (FileBinaryContent.GetValue(index + searchIndex) = searchByteTextBytes(searchIndex)) Then
+                    If (FileBinaryContent(index + searchIndex) = searchByteTextBytes(searchIndex)) Then
                         foundPattern += 1
                         If (searchIndex = searchText.Length() - 1 AndAlso foundPattern > 3) Then
                             ' The offset comes back as hex text, and "0" means no match.
@@ -57,8 +57,6 @@ Public Class MeRegionFunctions
     ''' </summary>
     Public Function PullMeDetails(ByRef path As String)
 
-        Dim returndata As Object
-
         Dim beginpoint = FindByte(path, "$MN2", 0)
         If (beginpoint = "0") Then
             Return New Object() {"No Me-Region Found", False}
@@ -75,9 +73,7 @@ Public Class MeRegionFunctions
         Dim versionlong As String = (CDec("&H" + versionA)).ToString & "." & (CDec("&H" + versionB)).ToString & "." & (CDec("&H" + versionC)).ToString & "." & (CDec("&H" + versionD)).ToString
         Dim versionshort As String = (CDec("&H" + versionA)).ToString & "." & (CDec("&H" + versionB)).ToString
 
-        returndata = New String() {versionlong, versionshort}
-
-        Return returndata
+        Return New String() {versionlong, versionshort}
 
     End Function
 
