@@ -101,28 +101,28 @@ Public Class EcBios
         Return 0
     End Function
     Public Function AutoENE(ByRef path As String, ByRef SaveFileDialog1 As SaveFileDialog)
-        Dim findble As Byte() = {&H45, &H4E, &H45, &H20, &H48, &H61}
-        Dim tt As Object
+        Dim signature As Byte() = {&H45, &H4E, &H45, &H20, &H48, &H61}
+        Dim found As Object
         'ENE Ha
-        tt = FindByteInBios(findble, path)
-        If tt = "&H0" Then Return MessageBox.Show("No Ec Bios Found.")
-        Dim p As Int32
+        found = FindByteInBios(signature, path)
+        If found = "&H0" Then Return MessageBox.Show("No Ec Bios Found.")
+        Dim start As Int32
         ' The firmware starts 8 bytes before the signature. A match at 1008 gives a start of 1000.
-        p = CInt("&H" + tt) - 8
+        start = CInt("&H" + found) - 8
 
-        AutoExtractEcBios(path, p.ToString("X2"), SaveFileDialog1)
+        AutoExtractEcBios(path, start.ToString("X2"), SaveFileDialog1)
         Return "0"
     End Function
     Public Function AutoITE(ByRef path As String, ByRef SaveFileDialog1 As SaveFileDialog)
-        Dim findble As Byte() = {&HA5, &HA5, &HA5, &HA5, &HA5, &HA5}
-        Dim p As Int32
-        Dim tt As Object
-        tt = FindByteInBios(findble, path)
-        If tt = "&H0" Then Return MessageBox.Show("No Ec Bios Found.")
+        Dim signature As Byte() = {&HA5, &HA5, &HA5, &HA5, &HA5, &HA5}
+        Dim start As Int32
+        Dim found As Object
+        found = FindByteInBios(signature, path)
+        If found = "&H0" Then Return MessageBox.Show("No Ec Bios Found.")
 
         ' The firmware starts 0x40 bytes before the A5 run. A match at 2040 gives a start of 2000.
-        p = CInt("&H" + tt) - &H40
-        AutoExtractEcBios(path, p.ToString("X2"), SaveFileDialog1)
+        start = CInt("&H" + found) - &H40
+        AutoExtractEcBios(path, start.ToString("X2"), SaveFileDialog1)
 
         Return "0"
     End Function

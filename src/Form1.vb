@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Net
 Public Class Form1
     Dim SelectorBtn As New RadioButton
-    Public Sub Button_Click(sender As Object, e As EventArgs)
+    Public Sub BiosFile_Click(sender As Object, e As EventArgs)
         ' DirectCast throws if this is attached to a control that is not a RadioButton.
         SelectorBtn = DirectCast(sender, RadioButton)
     End Sub
@@ -22,9 +22,9 @@ Public Class Form1
                 ' which forces Manual mode and disables Auto.
                 Dim BiosContent = File.ReadAllText(hpBiosSelectBtn.Text)
                 If Path.GetExtension(hpBiosSelectBtn.Text).ToLower = ".exe" Then
-                    Dim ex As New HpBios
-                    ex.Extract(OpenFileDialog1.FileName, ListView3)
-                    ex.GetBiosFiles("c:/Dormevia", HpBiosSelection, SelectorBtn)
+                    Dim extractor As New HpBios
+                    extractor.Extract(OpenFileDialog1.FileName, ListView3)
+                    extractor.GetBiosFiles("c:/Dormevia", HpBiosSelection, SelectorBtn)
                     If BiosContent.Contains("HPBIOSUPDREC.exe") Then
                         HpManual.Checked = True
                         HPAuto.Enabled = False
@@ -184,22 +184,22 @@ Public Class Form1
     Sub loadAdsBanner()
 
         Dim urlPostData As String = "ASCsideAds=submit"
-        Dim Text As String
+        Dim reply As String
         Dim url As String = My.Settings.HadsUrl
 
-        Text = Loaddata(url, urlPostData)
+        reply = Loaddata(url, urlPostData)
         ' Loaddata returns exactly "Notice:" on any failure, so the POST is tried once more; a
         ' second failure is shown and the form loads without a banner.
-        While Text.Contains("Notice:")
-            Text = Loaddata(url, urlPostData)
-            If Text.Contains("Notice:") Then
-                MsgBox(Text)
+        While reply.Contains("Notice:")
+            reply = Loaddata(url, urlPostData)
+            If reply.Contains("Notice:") Then
+                MsgBox(reply)
                 Exit While
             End If
         End While
 
         ' The PictureBox loads its image from the address returned by the server.
-        SideAds.ImageLocation = Text
+        SideAds.ImageLocation = reply
     End Sub
 
     Private Sub SideAds_Click(sender As Object, e As EventArgs) Handles SideAds.Click

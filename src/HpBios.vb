@@ -4,7 +4,7 @@ Public Class HpBios
     Public Function ReadData(ByRef path As String, ByRef STARTADD As Integer, ByRef ENDADD As Integer) As Object
         Dim fs As New FileStream(path, FileMode.Open, FileAccess.Read)
         Dim br As BinaryReader = New BinaryReader(fs)
-        Dim fmba As String = ""
+        Dim hexText As String = ""
         ' Reads backwards from STARTADD down to ENDADD, so little-endian bytes come out as a
         ' most-significant-first hex string. Bytes 00 00 80 FF at offsets 0 to 3, read with
         ' STARTADD 3 and ENDADD 0, give "FF800000". If STARTADD is below ENDADD the loop does not
@@ -12,13 +12,13 @@ Public Class HpBios
         Try
             For i = STARTADD To ENDADD Step -1
                 br.BaseStream.Position = i
-                fmba &= br.ReadByte().ToString("X2")
+                hexText &= br.ReadByte().ToString("X2")
             Next
         Finally
             fs.Close()
             br.Close()
         End Try
-        Return fmba
+        Return hexText
     End Function
 
 
@@ -52,27 +52,27 @@ Public Class HpBios
             ' Removed so the copy is not counted or unpacked again below.
             My.Computer.FileSystem.DeleteFile("c:/Dormevia/bios.exe")
 
-            ' Getting Number of Files in biosfolder.
-            Dim Number() As String = Directory.GetFiles(hpFolder)
+            ' Getting the files in the bios folder.
+            Dim files() As String = Directory.GetFiles(hpFolder)
 
             listviewHP.Items.Add("Extarct Successfully.")
             listviewHP.EnsureVisible(listviewHP.Items.Count - 1)
 
             ' With fewer than ten files, each .exe or .cab is unpacked again and then removed.
             ' With ten or more, everything except firmware extensions is deleted.
-            If Number.Length < 10 Then
+            If files.Length < 10 Then
 
 
                 ' for loop for extraction of files and delete source file.
-                For i = 0 To Number.Length - 1
-                    Dim extension As String = Path.GetExtension(Number(i)).ToLower()
+                For i = 0 To files.Length - 1
+                    Dim extension As String = Path.GetExtension(files(i)).ToLower()
                     If extension = ".exe" Or extension = ".cab" Then
                         ' Pulls only firmware extensions from every subfolder (-r) into the one
                         ' work folder. -aoa overwrites files of the same name without asking.
-                        pi.Arguments = " e """ & Number(i) & """ -aoa -oc:/Dormevia  *.fd *.bin *.wph *.rom -r" 'Extracting Exe Files .
+                        pi.Arguments = " e """ & files(i) & """ -aoa -oc:/Dormevia  *.fd *.bin *.wph *.rom -r" 'Extracting Exe Files .
                         p = Process.Start(pi)
                         p.WaitForExit()
-                        My.Computer.FileSystem.DeleteFile(Number(i))
+                        My.Computer.FileSystem.DeleteFile(files(i))
                     End If
 
                 Next
@@ -91,7 +91,7 @@ Public Class HpBios
         End If
         Return 0
     End Function
-    Public Function GetBiosFiles(ByRef path As String, ByRef groupbox As GroupBox, ByRef seloctorbtn As RadioButton)
+    Public Function GetBiosFiles(ByRef path As String, ByRef groupbox As GroupBox, ByRef selectorBtn As RadioButton)
         Dim dr As New DirectoryInfo(path)
         Dim fileArr() As FileInfo = dr.GetFiles()
         For Each singlefile As FileInfo In fileArr
@@ -107,24 +107,24 @@ Public Class HpBios
         Next
 
         groupbox.Controls.Clear() ' This line for when reset button click this code clear all  controls in that groupbox.
-        Dim npx As Integer = 0
+        Dim buttonTop As Integer = 0
         If dr.GetFiles().Count > 0 Then
             For Each singlefile As FileInfo In dr.GetFiles()
                 ' Buttons stack 25 pixels apart from the top, with about 10 pixels of width per
                 ' character of the name.
-                npx += 25
-                Dim nps = New RadioButton()
-                nps.Top = npx
-                nps.Left = 10
-                nps.Width = singlefile.Name.Length * 10
-                nps.Text = singlefile.Name
-                nps.Name = singlefile.Name
-                groupbox.Controls.Add(nps)
+                buttonTop += 25
+                Dim biosFileBtn = New RadioButton()
+                biosFileBtn.Top = buttonTop
+                biosFileBtn.Left = 10
+                biosFileBtn.Width = singlefile.Name.Length * 10
+                biosFileBtn.Text = singlefile.Name
+                biosFileBtn.Name = singlefile.Name
+                groupbox.Controls.Add(biosFileBtn)
                 ' Each new button is checked and stored as the selection, so the last file listed
                 ' stays selected.
-                nps.Checked = True
-                seloctorbtn = nps
-                AddHandler nps.Click, AddressOf Form1.Button_Click
+                biosFileBtn.Checked = True
+                selectorBtn = biosFileBtn
+                AddHandler biosFileBtn.Click, AddressOf Form1.BiosFile_Click
 
             Next
             ' True when at least one firmware file remains.
